@@ -75,6 +75,7 @@ Partial Class PP_Forgotpassword
                     MailBody = MailBody.Replace("[@ActivationLink]", PasswordlLink)
 
                     If Func.SendMail(txtemail.Value, "Reset Password ", MailBody, "", "") Then
+                        divMessage.InnerText = "Password reset link has been sent to your registered email id"
                         divMessage.Style.Add("display", "block")
                         objPortalUserBLL.UpdateActivationID(PUN_SLNo, ActiveID)
                     End If
