@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # Builds src/App.vbproj into the site's bin/ and runs the site: the mail server's stand-in (aiosmtpd on 127.0.0.1:2525),
 # fastcgi-mono-server4 and nginx.
-#   bash site.sh start [PORT]   serves http://127.0.0.1:PORT/PP/Forgotpassword.aspx (PORT 8080 by default); mail lands in run/maildir
+#   bash site.sh start [PORT]   serves http://127.0.0.1:PORT/PP/Forgotpassword.aspx (PORT 8080 by default); mail lands in run/site/maildir
 #   bash site.sh stop
 #   bash site.sh test           starts a fresh copy of the site on port 8081 (run/test) and runs the tests against it
 set -euo pipefail
