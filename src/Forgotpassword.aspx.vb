@@ -66,7 +66,7 @@ Partial Class PP_Forgotpassword
                     MailBody = MailBody.Replace("[@UserName]", DisplayName)
                     MailBody = MailBody.Replace("[@Hospital]", hosp.HospitalName)
 
-                    PasswordlLink = Request.Url.AbsoluteUri.ToLower()
+                    PasswordlLink = New Uri(New Uri(System.Configuration.ConfigurationManager.AppSettings("PortalUrl")), Request.Url.PathAndQuery).AbsoluteUri.ToLower()
                     PasswordlLink = PasswordlLink.Replace("/forgotpassword.aspx", "/resetpassword.aspx")
                     If Request.Url.Query.Length > 0 Then
                         PasswordlLink = PasswordlLink.Replace(Request.Url.Query.ToLower(), "")
@@ -78,6 +78,9 @@ Partial Class PP_Forgotpassword
                         divMessage.InnerText = "Password reset link has been sent to your registered email id"
                         divMessage.Style.Add("display", "block")
                         objPortalUserBLL.UpdateActivationID(PUN_SLNo, ActiveID)
+                    Else
+                        divMessage.InnerText = "Password reset link could not be sent, please try again later"
+                        divMessage.Style.Add("display", "block")
                     End If
 
                 End If
@@ -88,6 +91,8 @@ Partial Class PP_Forgotpassword
             End If
         Catch ex As Exception
             Func.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            divMessage.InnerText = "Password reset link could not be sent, please try again later"
+            divMessage.Style.Add("display", "block")
         End Try
 
 

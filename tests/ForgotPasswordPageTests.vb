@@ -4,7 +4,8 @@ Imports System.Net.Http
 Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
-' Runs against the site that `bash site.sh test` starts: SITE_URL, SITE_ROOT (its folder, with App_Data) and MAILDIR (the SMTP stand-in's).
+' Runs against the site that `bash site.sh test` starts: SITE_URL, PORTAL_URL (its PortalUrl setting), SITE_ROOT (its folder, with App_Data)
+' and MAILDIR (the SMTP stand-in's).
 Public Class ForgotPasswordPageTests
 
     Private Shared ReadOnly SiteUrl As String = Environment.GetEnvironmentVariable("SITE_URL") & "/PP/Forgotpassword.aspx"
@@ -84,7 +85,8 @@ Public Class ForgotPasswordPageTests
         Assert.Single(mails)
         Assert.Contains("Dear Ann Lee", mails(0))
         Assert.Contains("St. Mary Hospital", mails(0))
-        Dim id As String = Regex.Match(mails(0), "/pp/resetpassword\.aspx\?Id=([^""<\s]+)").Groups(1).Value
+        Dim link As String = Environment.GetEnvironmentVariable("PORTAL_URL") & "/pp/resetpassword.aspx?Id="
+        Dim id As String = Regex.Match(mails(0), Regex.Escape(link) & "([^""<\s]+)").Groups(1).Value
         Assert.Equal(id, Sql("SELECT PUC_ACTIVATIONID FROM PORTALUSER WHERE PUC_EMAIL = @p0", email))
         Assert.DoesNotContain("|", id)
         Assert.True(Convert.FromBase64String(id).Length >= 32) ' IV and at least one block of cipher text
@@ -112,7 +114,7 @@ Public Class ForgotPasswordPageTests
         Dim email As String = NewUser("Cy Doe", Nothing)
         Dim log As String = Path.Combine(AppData, "ErrorLog.log")
         Dim before As Long = If(File.Exists(log), New FileInfo(log).Length, 0)
-        Assert.Null(New Browser().Reset(email))
+        Assert.Equal("Password reset link could not be sent, please try again later", New Browser().Reset(email))
         Assert.Empty(MailsTo(email))
         Assert.Contains("Exception", File.ReadAllText(log).Substring(CInt(before)))
         Assert.IsType(Of DBNull)(Sql("SELECT PUC_ACTIVATIONID FROM PORTALUSER WHERE PUC_EMAIL = @p0", email))
