@@ -55,10 +55,11 @@ case "${1:-}" in
         rm -f "$test/site/App_Data/"*.db "$test/site/App_Data/"*.log
         cp src/bin/* "$test/site/bin/"
         # the links in the mails take the host from the setting, not from the request (the tests open 127.0.0.1)
-        sed -i 's|"PortalUrl" value="[^"]*"|"PortalUrl" value="http://localhost:8081"|' "$test/site/Web.config"
+        portal=http://localhost:8081
+        sed -i "s|\"PortalUrl\" value=\"[^\"]*\"|\"PortalUrl\" value=\"$portal\"|" "$test/site/Web.config"
         trap 'down "$test"' EXIT
         up "$test/site" 8081 "$test"
-        SITE_URL=http://127.0.0.1:8081 PORTAL_URL=http://localhost:8081 SITE_ROOT="$test/site" MAILDIR="$test/maildir" dotnet test tests/PageTests.vbproj -nologo ;;
+        SITE_URL=http://127.0.0.1:8081 PORTAL_URL=$portal SITE_ROOT="$test/site" MAILDIR="$test/maildir" dotnet test tests/PageTests.vbproj -nologo ;;
     *)
         echo "usage: bash site.sh start [PORT] | stop | test" >&2
         exit 2 ;;
