@@ -52,7 +52,7 @@ Partial Class PP_Forgotpassword
                     Dim hosp As New HospitalDto
                     Dim objhosp As New HospitalBLL
                     Dim Crt As New Criteria
-                    Dim PasswordlLink As String = ""
+                    Dim PasswordLink As String = ""
 
                     ' get hospitalname from db
 
@@ -66,13 +66,13 @@ Partial Class PP_Forgotpassword
                     MailBody = MailBody.Replace("[@UserName]", DisplayName)
                     MailBody = MailBody.Replace("[@Hospital]", hosp.HospitalName)
 
-                    PasswordlLink = New Uri(New Uri(System.Configuration.ConfigurationManager.AppSettings("PortalUrl")), Request.Url.PathAndQuery).AbsoluteUri.ToLower()
-                    PasswordlLink = PasswordlLink.Replace("/forgotpassword.aspx", "/resetpassword.aspx")
+                    PasswordLink = New Uri(New Uri(System.Configuration.ConfigurationManager.AppSettings("PortalUrl")), Request.Url.PathAndQuery).AbsoluteUri.ToLower()
+                    PasswordLink = PasswordLink.Replace("/forgotpassword.aspx", "/resetpassword.aspx")
                     If Request.Url.Query.Length > 0 Then
-                        PasswordlLink = PasswordlLink.Replace(Request.Url.Query.ToLower(), "")
+                        PasswordLink = PasswordLink.Replace(Request.Url.Query.ToLower(), "")
                     End If
-                    PasswordlLink = PasswordlLink & "?Id=" & ActiveID
-                    MailBody = MailBody.Replace("[@ActivationLink]", PasswordlLink)
+                    PasswordLink = PasswordLink & "?Id=" & ActiveID
+                    MailBody = MailBody.Replace("[@ActivationLink]", PasswordLink)
 
                     If Func.SendMail(txtemail.Value, "Reset Password ", MailBody, "", "") Then
                         divMessage.InnerText = "Password reset link has been sent to your registered email id"
