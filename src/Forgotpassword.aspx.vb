@@ -26,8 +26,7 @@ Partial Class PP_Forgotpassword
             If txtemail.Value.Trim().Length > 0 Then
 
                 ' get user details
-                Dim objBLL As New PortalUserBLL
-                Dim dt As DataTable = objBLL.GetAllPortalUsers
+                Dim dt As DataTable = objPortalUserBLL.GetAllPortalUsers
 
                 If Not IsNothing(dt) Then
                     If dt.Rows.Count > 0 Then
@@ -49,7 +48,7 @@ Partial Class PP_Forgotpassword
 
                 If DisplayName <> "" Then
 
-                    Dim hosp As New HospitalDto
+                    Dim hosp As HospitalDto
                     Dim objhosp As New HospitalBLL
                     Dim Crt As New Criteria
                     Dim PasswordLink As String = ""
